@@ -132,6 +132,13 @@ Module modCommon
         GetStr = uMyung
     End Function
 
+    ''' <summary>
+    ''' True when the file FileName exists.
+    ''' </summary>
+    Function Exists(FileName As String) As Boolean
+        Exists = System.IO.File.Exists(FileName)
+    End Function
+
     Public Function ComputerIPSeek(nComputer As String) As String
         Dim strHostName As String = nComputer
         Dim getHost As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(strHostName)

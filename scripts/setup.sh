@@ -1,0 +1,79 @@
+#!/usr/bin/env bash
+# Prepares this machine for talneRio; sourced by test.sh and start.sh from the project's root.
+# - Installs the Debian packages it needs (Mono, MariaDB, unixODBC with MariaDB's ODBC driver, Xvfb).
+# - Registers MariaDB's ODBC driver under the name the program asks for, "MySQL ODBC 3.51 Driver".
+# - Starts two MariaDB servers, each only when it isn't already up:
+#     the source, a stand-in for the clinic's MySQL server: 127.0.0.1:3306 and the socket
+#       /run/mysqld/mysqld.sock (where the driver looks for LOCALHOST), user csuser;
+#     the target MariaDB: 127.0.0.1:3106, user root, utf8mb4.
+#   Both with an empty secure-file-priv, so both reach the program's export folder.
+# - Loads data/sample.sql into the source when it has no cs2002 yet.
+# - Starts Xvfb on :99 when no DISPLAY is set.
+set -e
+ROOT=$(pwd)
+DB=${TALNERIO_DB:-/var/tmp/talneRio}
+SOURCE_SOCKET=/run/mysqld/mysqld.sock
+TARGET_SOCKET=$DB/target.sock
+PACKAGES="mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-system-data4.0-cil
+  mariadb-server mariadb-client unixodbc odbc-mariadb xvfb fonts-nanum gcc libc6-dev"
+SUDO=; [ "$(id -u)" = 0 ] || SUDO=sudo
+
+missing=$(for p in $PACKAGES; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
+if [ -n "$missing" ]; then
+  $SUDO apt-get update -q
+  DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q --no-install-recommends $missing
+fi
+
+if ! odbcinst -q -d -n "MySQL ODBC 3.51 Driver" >/dev/null 2>&1; then
+  ini=$(mktemp)
+  printf '[MySQL ODBC 3.51 Driver]\nDescription=MariaDB Connector/ODBC\nDriver=libmaodbc.so\n' > "$ini"
+  $SUDO odbcinst -i -d -f "$ini"
+  rm -f "$ini"
+fi
+
+up() { (exec 3<> "/dev/tcp/127.0.0.1/$1") 2>/dev/null; }
+start_server() { # name port socket
+  local dir=$DB/$1 port=$2 socket=$3
+  up "$port" && return 0
+  mkdir -p "$dir"
+  $SUDO mkdir -p "$(dirname "$socket")"; $SUDO chown "$(id -un)" "$(dirname "$socket")"
+  [ -d "$dir/data/mysql" ] || mariadb-install-db --no-defaults --datadir="$dir/data" --user="$(id -un)" > "$dir/install.log" 2>&1
+  setsid mariadbd --no-defaults --datadir="$dir/data" --user="$(id -un)" --port="$port" --bind-address=127.0.0.1 \
+    --socket="$socket" --pid-file="$dir/mariadbd.pid" --secure-file-priv= --skip-name-resolve \
+    --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci < /dev/null > "$dir/server.log" 2>&1 &
+  for _ in $(seq 60); do
+    up "$port" && return 0
+    sleep 1
+  done
+  echo "the $1 server did not start:"; cat "$dir/server.log"; return 1
+}
+mkdir -p "$DB"
+start_server source 3306 "$SOURCE_SOCKET"
+start_server target 3106 "$TARGET_SOCKET"
+
+mariadb -S "$SOURCE_SOCKET" <<'SQL'
+DELETE FROM mysql.global_priv WHERE User = '';
+FLUSH PRIVILEGES;
+CREATE USER IF NOT EXISTS csuser@'%' IDENTIFIED BY 'YOUR_PASSWORD';
+CREATE USER IF NOT EXISTS csuser@localhost IDENTIFIED BY 'YOUR_PASSWORD';
+GRANT ALL ON *.* TO csuser@'%';
+GRANT ALL ON *.* TO csuser@localhost;
+SQL
+mariadb -S "$TARGET_SOCKET" <<'SQL'
+CREATE USER IF NOT EXISTS root@'%' IDENTIFIED BY 'YOUR_PASSWORD';
+GRANT ALL ON *.* TO root@'%' WITH GRANT OPTION;
+SQL
+if [ -z "$(mariadb -S "$SOURCE_SOCKET" -N -e "SHOW DATABASES LIKE 'cs2002'")" ]; then
+  mariadb -S "$SOURCE_SOCKET" --default-character-set=utf8mb4 < "$ROOT/data/sample.sql"
+fi
+
+if [ -z "${DISPLAY:-}" ]; then
+  export DISPLAY=:99
+  if ! [ -e /tmp/.X11-unix/X99 ]; then
+    setsid Xvfb :99 -screen 0 1280x1024x24 < /dev/null > "$DB/xvfb.log" 2>&1 &
+    sleep 2
+  fi
+fi
+
+# Builds the GetPrivateProfileString stand-in beside the program in folder $1.
+build_kernel32() { gcc -shared -fPIC -O2 -o "$1/libkernel32.so" "$ROOT/stubs/kernel32.c"; }
