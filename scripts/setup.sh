@@ -1,10 +1,10 @@
 #!/usr/bin/env bash
 # Prepares this machine for talneRio; sourced by test.sh and start.sh from the project's root.
 # - Installs the Debian packages it needs (Mono, MariaDB, unixODBC with MariaDB's ODBC driver, Xvfb).
-# - Registers MariaDB's ODBC driver under the name the program asks for, "MySQL ODBC 3.51 Driver".
+# - Registers MariaDB's ODBC driver, with the mend of stubs/odbc_catalog.c, under the name the
+#   program asks for, "MySQL ODBC 3.51 Driver".
 # - Starts two MariaDB servers, each only when it isn't already up:
-#     the source, a stand-in for the clinic's MySQL server: 127.0.0.1:3306 and the socket
-#       /run/mysqld/mysqld.sock (where the driver looks for LOCALHOST), user csuser;
+#     the source, a stand-in for the clinic's MySQL server: 127.0.0.1:3306, user csuser;
 #     the target MariaDB: 127.0.0.1:3106, user root, utf8mb4.
 #   Both with an empty secure-file-priv, so both reach the program's export folder.
 # - Loads data/sample.sql into the source when it has no cs2002 yet.
@@ -12,11 +12,12 @@
 set -e
 ROOT=$(pwd)
 DB=${TALNERIO_DB:-/var/tmp/talneRio}
-SOURCE_SOCKET=/run/mysqld/mysqld.sock
+SOURCE_SOCKET=$DB/source.sock
 TARGET_SOCKET=$DB/target.sock
 PACKAGES="mono-runtime mono-devel libmono-system-windows-forms4.0-cil libmono-system-data4.0-cil
   mariadb-server mariadb-client unixodbc odbc-mariadb xvfb fonts-nanum gcc libc6-dev"
 SUDO=; [ "$(id -u)" = 0 ] || SUDO=sudo
+mkdir -p "$DB"
 
 missing=$(for p in $PACKAGES; do dpkg -s "$p" >/dev/null 2>&1 || echo "$p"; done)
 if [ -n "$missing" ]; then
@@ -24,10 +25,14 @@ if [ -n "$missing" ]; then
   DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q --no-install-recommends $missing
 fi
 
-if ! odbcinst -q -d -n "MySQL ODBC 3.51 Driver" >/dev/null 2>&1; then
+# MariaDB's ODBC driver with the catalog mend of stubs/odbc_catalog.c, under the name the program asks for.
+MAODBC=$(dpkg -L odbc-mariadb | grep '/libmaodbc\.so$')
+gcc -shared -fPIC -O2 -o "$DB/libodbc_catalog.so" "$ROOT/stubs/odbc_catalog.c" \
+  -Wl,--no-as-needed "$MAODBC" -Wl,-rpath,"$(dirname "$MAODBC")" -ldl
+if ! odbcinst -q -d -n "MySQL ODBC 3.51 Driver" 2>/dev/null | grep -qx "Driver=$DB/libodbc_catalog.so"; then
   ini=$(mktemp)
-  printf '[MySQL ODBC 3.51 Driver]\nDescription=MariaDB Connector/ODBC\nDriver=libmaodbc.so\n' > "$ini"
-  $SUDO odbcinst -i -d -f "$ini"
+  printf '[MySQL ODBC 3.51 Driver]\nDescription=MariaDB Connector/ODBC\nDriver=%s\n' "$DB/libodbc_catalog.so" > "$ini"
+  $SUDO odbcinst -i -d -r -f "$ini"
   rm -f "$ini"
 fi
 
@@ -36,7 +41,6 @@ start_server() { # name port socket
   local dir=$DB/$1 port=$2 socket=$3
   up "$port" && return 0
   mkdir -p "$dir"
-  $SUDO mkdir -p "$(dirname "$socket")"; $SUDO chown "$(id -un)" "$(dirname "$socket")"
   [ -d "$dir/data/mysql" ] || mariadb-install-db --no-defaults --datadir="$dir/data" --user="$(id -un)" > "$dir/install.log" 2>&1
   setsid mariadbd --no-defaults --datadir="$dir/data" --user="$(id -un)" --port="$port" --bind-address=127.0.0.1 \
     --socket="$socket" --pid-file="$dir/mariadbd.pid" --secure-file-priv= --skip-name-resolve \
@@ -47,7 +51,6 @@ start_server() { # name port socket
   done
   echo "the $1 server did not start:"; cat "$dir/server.log"; return 1
 }
-mkdir -p "$DB"
 start_server source 3306 "$SOURCE_SOCKET"
 start_server target 3106 "$TARGET_SOCKET"
 

@@ -190,6 +190,7 @@ Re_Start:
                 ''' <remakrs>
                 ''' Count하기(objquery)
                 ''' </remakrs>
+                If tlExist("test.tablelist", dbName, tableName) = False Then tempTableInsert("test.tablelist", dbName, tableName, convIndex)
                 MysqlTblCount = MysqlTableCount(tCon, dbName, tableName)
                 ' An empty source table is marked with status "1" and not exported, so the MariaDB
                 ' table is left as it is.
@@ -391,6 +392,13 @@ NextDBConv:
         ' thisYmd stays at the default date when no valid range was found.
         If thisYmd = Nothing Then emrfConv = False
 
+        ' On a retry the table is emptied once, before the first pass, so a day-by-day copy keeps
+        ' every day it loads.
+        If RedataSet = True Then
+            sqlQuery = " TRUNCATE " & tblName
+            My_EXECUTE(myCon, sqlQuery, dbName)
+        End If
+        ''' <==== Truncate후 Insert문 실행
         FileName = ""
         Do
             ''' <remarks>
@@ -428,11 +436,6 @@ NextDBConv:
             ''' </summary>
             lblInfo.Text = tblName & " 테이블 Import중... "
             Application.DoEvents()
-            If RedataSet = True Then
-                sqlQuery = " TRUNCATE " & tblName
-                My_EXECUTE(myCon, sqlQuery, dbName)
-            End If
-            ''' <==== Truncate후 Insert문 실행
 
             ''' <remarks>
             ''' LOAD DATA INFILE '파일위치' REPLACE INTO TABLE DoctorMaster CHARACTER SET utf8 FIELDS TERMINATED BY '\t' OPTIONALLY ENCLOSED BY '""' (COL,List...);

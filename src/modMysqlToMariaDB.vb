@@ -289,7 +289,7 @@ Module modMysqlToMariaDB
     Public Function tableLayoutSeek(tCon As Odbc.OdbcConnection,
                                     dbName As String,
                                     tblName As String,
-                                    Optional autoFieldName As String = "") As String
+                                    Optional ByRef autoFieldName As String = "") As String
         Dim tTableLayout As String = ""
         Dim tQuery As String
 
