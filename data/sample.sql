@@ -133,3 +133,11 @@ DROP DATABASE IF EXISTS stat;
 CREATE DATABASE stat CHARACTER SET euckr;
 CREATE TABLE stat.statmonth (sm_ym CHAR(6) NOT NULL, sm_total INT NOT NULL DEFAULT 0, sm_memo VARCHAR(50) NULL, PRIMARY KEY (sm_ym));
 INSERT INTO stat.statmonth VALUES ('202511', 120, '11월 매출'), ('202512', 135, '12월 매출');
+
+-- ERP 일별 집계: enough tables that a user can stop a conversion of everything in time
+DELIMITER //
+FOR d IN 1 .. 40 DO
+  EXECUTE IMMEDIATE CONCAT('CREATE TABLE stat.statday', LPAD(d, 2, '0'), ' (sd_no INT NOT NULL, sd_memo VARCHAR(50) NOT NULL, PRIMARY KEY (sd_no))');
+  EXECUTE IMMEDIATE CONCAT('INSERT INTO stat.statday', LPAD(d, 2, '0'), ' VALUES (1, ''오전 매출''), (2, ''오후 매출'')');
+END FOR //
+DELIMITER ;

@@ -43,7 +43,9 @@ Public Class ConvertTests
                                    "chung01.cjr202512 2 01 20", "disk01.ckb202512 1 01 20",
                                    "hanchung02.cjr202512 1 02 20", "handisk02.ckb202511 1 02 20",
                                    "emr.emrchart 2  30", "emr.emrchartforms 2  31", "emr.emrf0001 4  31",
-                                   "exam.examresult 2  40", "stat.statmonth 2  50"}, Listed(form))
+                                   "exam.examresult 2  40"}.Concat(
+                                   From day In Enumerable.Range(1, 40) Select $"stat.statday{day:00} 2  50").Concat(
+                                  {"stat.statmonth 2  50"}), Listed(form))
                      Assert.Empty(Messages)
                  End Sub)
     End Sub
