@@ -1,15 +1,10 @@
 ''' <summary>Jobs 5 to 8 and 10: stop, table search, tick all, the group boxes and exit.</summary>
 Public Class ControlTests
-    Private Shared Sub SearchBasic(form As FrmMysqlToMariaDB)
-        Tick(form, form.chkKicho0, form.chkKicho1, form.chkKicho2, form.chkKicho3)
-        form.btnSearch.PerformClick()
-    End Sub
-
     <Fact>
     Sub Stop_ends_the_conversion_after_the_current_table_and_the_next_convert_goes_on()
         ResetTarget()
         WithForm(Sub(form)
-                     SearchBasic(form)
+                     Search(form, form.chkKicho0, form.chkKicho1, form.chkKicho2, form.chkKicho3)
                      Dim all = Listed(form)
                      Dim clickStop As EventHandler = Sub(sender, e)
                                                          If form.Lbl.Text.Contains(" 3 / ") Then form.btnStop.PerformClick()
@@ -33,7 +28,7 @@ Public Class ControlTests
     <Fact>
     Sub Table_search_selects_the_next_matching_row_wrapping_to_the_top()
         WithForm(Sub(form)
-                     SearchBasic(form)
+                     Search(form, form.chkKicho0, form.chkKicho1, form.chkKicho2, form.chkKicho3)
                      Dim selected = Function(text As String)
                                         form.txtTbl.Text = text
                                         Raise(form.txtTbl, "OnKeyDown", New KeyEventArgs(Keys.Return))
@@ -48,7 +43,7 @@ Public Class ControlTests
     <Fact>
     Sub A_click_on_the_tick_header_unticks_then_ticks_every_row()
         WithForm(Sub(form)
-                     SearchBasic(form)
+                     Search(form, form.chkKicho0, form.chkKicho1, form.chkKicho2, form.chkKicho3)
                      Dim rows = form.dgv.RowCount
                      Dim headerClick = New DataGridViewCellMouseEventArgs(0, -1, 5, 5, New MouseEventArgs(MouseButtons.Left, 1, 5, 5, 0))
                      Raise(form.dgv, "OnColumnHeaderMouseClick", headerClick)

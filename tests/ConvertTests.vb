@@ -2,11 +2,6 @@
 Public Class ConvertTests
     Private ReadOnly LogFolder As String = IO.Path.Combine(Application.StartupPath, "temp_MysqlToMariaDB")
 
-    Private Shared Sub Search(form As FrmMysqlToMariaDB, ParamArray boxes As CheckBox())
-        Tick(form, boxes)
-        form.btnSearch.PerformClick()
-    End Sub
-
     Private Shared Sub SetPeriod(form As FrmMysqlToMariaDB, first As Date, last As Date)
         form.dtpSymd.Value = first
         form.dtpEymd.Value = last

@@ -73,6 +73,12 @@ Friend Module FormDriver
         Next
     End Sub
 
+    ''' <summary>Ticks exactly the given category boxes and clicks 조회.</summary>
+    Sub Search(form As FrmMysqlToMariaDB, ParamArray boxes As CheckBox())
+        Tick(form, boxes)
+        form.btnSearch.PerformClick()
+    End Sub
+
     ''' <summary>The grid as the user reads it: "database.table count saup index", ticked rows only.</summary>
     Function Listed(form As FrmMysqlToMariaDB, Optional ticked As Boolean = True) As List(Of String)
         Return (From r As DataGridViewRow In form.dgv.Rows
