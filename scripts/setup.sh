@@ -55,12 +55,8 @@ start_server source 3306 "$SOURCE_SOCKET"
 start_server target 3106 "$TARGET_SOCKET"
 
 mariadb -S "$SOURCE_SOCKET" <<'SQL'
-DELETE FROM mysql.global_priv WHERE User = '';
-FLUSH PRIVILEGES;
 CREATE USER IF NOT EXISTS csuser@'%' IDENTIFIED BY 'YOUR_PASSWORD';
-CREATE USER IF NOT EXISTS csuser@localhost IDENTIFIED BY 'YOUR_PASSWORD';
 GRANT ALL ON *.* TO csuser@'%';
-GRANT ALL ON *.* TO csuser@localhost;
 SQL
 mariadb -S "$TARGET_SOCKET" <<'SQL'
 CREATE USER IF NOT EXISTS root@'%' IDENTIFIED BY 'YOUR_PASSWORD';
