@@ -8,7 +8,7 @@
 #     the target MariaDB: 127.0.0.1:3106, user root, utf8mb4.
 #   Both with an empty secure-file-priv, so both reach the program's export folder.
 # - Loads data/sample.sql into the source when it has no cs2002 yet.
-# - Starts Xvfb on :99 when no DISPLAY is set.
+# - Starts Xvfb on :99 when no DISPLAY is set and none answers there.
 set -e
 ROOT=$(pwd)
 DB=${TALNERIO_DB:-/var/tmp/talneRio}
@@ -66,11 +66,15 @@ if [ -z "$(mariadb -S "$SOURCE_SOCKET" -N -e "SHOW DATABASES LIKE 'cs2002'")" ];
   mariadb -S "$SOURCE_SOCKET" --default-character-set=utf8mb4 < "$ROOT/data/sample.sql"
 fi
 
+# A socket or lock left by an Xvfb that has ended is cleared first.
+x_up() { python3 -c "import socket; socket.socket(socket.AF_UNIX).connect('/tmp/.X11-unix/X99')" 2>/dev/null; }
 if [ -z "${DISPLAY:-}" ]; then
   export DISPLAY=:99
-  if ! [ -e /tmp/.X11-unix/X99 ]; then
+  if ! x_up; then
+    rm -f /tmp/.X99-lock /tmp/.X11-unix/X99 2>/dev/null || true
     setsid Xvfb :99 -screen 0 1280x1024x24 < /dev/null > "$DB/xvfb.log" 2>&1 &
-    sleep 2
+    for _ in $(seq 30); do x_up && break; sleep 1; done
+    x_up || { echo "Xvfb did not start:"; cat "$DB/xvfb.log"; false; }
   fi
 fi
 
