@@ -315,12 +315,12 @@ NextDBConv:
         directoryPath = directoryInfo.FullName
 
         tempFileNameSeek = directoryPath & "\" & tmpName
-        ' INTO OUTFILE fails if the target already exists. The returned name also gets a
-        ' millisecond timestamp, so each export writes a fresh file.
-        If Dir(tempFileNameSeek) <> "" Then Kill(tempFileNameSeek)
         directoryInfo = Nothing
         ' For example, tblName "doctor" gives "<path>\doctor_0315142530123.mtm".
         tempFileNameSeek = tempFileNameSeek & "_" & Format(Date.Now, "MMddHHmmssfff") & ".mtm"
+        ' INTO OUTFILE fails if the target already exists. Two exports in the same millisecond
+        ' get the same name, so a file left at the returned name (already loaded) is removed.
+        If Dir(tempFileNameSeek) <> "" Then Kill(tempFileNameSeek)
     End Function
 
     Private Function tableConvMariaFromFile(tCon As OdbcConnection, ByRef myCon As MySqlConnection, dbName As String, tblName As String, convIndex As Integer,

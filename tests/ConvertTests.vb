@@ -211,6 +211,7 @@ Public Class ConvertTests
                      Assert.Equal(1, count("O 데이터 재변환 성공 - Database: emr\s+Table: emrf0001"))
                  End Sub)
         Assert.Equal(4, Rows("emr.emrf0001").Count)
+        ResetTarget() ' the table left without ecf_name would fail a later conversion
     End Sub
 
     <Fact>
