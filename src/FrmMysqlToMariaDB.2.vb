@@ -47,8 +47,8 @@ Partial Public Class FrmMysqlToMariaDB
         inCon += "DRIVER={MySQL ODBC 3.51 Driver};"
         inCon += "SERVER=" & WSREC.UserDir & ";"
         inCon += "PORT=" & WSREC.Setup248 & ";"
-        inCon += "UID=csuser;"
-        inCon += "PWD=YOUR_PASSWORD;"
+        inCon += "UID=" & Trim(txtSUID.Text) & ";"
+        inCon += "PWD=" & Trim(txtSpwd.Text) & ";"
         inCon += "OPTION=16427"
         Con.ConnectionString = inCon
         Try

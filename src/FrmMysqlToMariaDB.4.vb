@@ -119,10 +119,12 @@ Partial Public Class FrmMysqlToMariaDB
             dataBaseConv = False
             Exit Function
         End If
-        Call mariaDbFromMysqlConv(Con, myDbConn, termIndex, Symd, Eymd, ConvTime, tblDelete)
-        dataBaseConv = True
-
-        If myDbConn.State = ConnectionState.Open Then myDbConn.Close()
+        Try
+            Call mariaDbFromMysqlConv(Con, myDbConn, termIndex, Symd, Eymd, ConvTime, tblDelete)
+            dataBaseConv = True
+        Finally
+            If myDbConn.State = ConnectionState.Open Then myDbConn.Close()
+        End Try
         myDbConn = Nothing
     End Function
 

@@ -312,16 +312,17 @@ Module modMysqlToMariaDB
             tType = UCase(Trim(Row.Item("Type") & ""))
 
             ' Personal-number columns are widened to hold the hex ciphertext written by the update
-            ' that encryptFieldExist builds. CASH and CASHLOG get the wider size.
-            If InStr(1, tField, "jumin") > 0 Then
+            ' that encryptFieldExist builds, whatever the case of their names. CASH and CASHLOG get
+            ' the wider size.
+            If InStr(1, UCase(tField), "JUMIN") > 0 Or InStr(1, UCase(tField), "SINBUNNUM") > 0 Then
                 If UCase(tblName) = "CASH" Or UCase(tblName) = "CASHLOG" Then
                     tType = "VARCHAR(192)"
                 Else
                     tType = "VARCHAR(96)"
                 End If
-            ElseIf InStr(1, tField, "cardno") > 0 Then
+            ElseIf InStr(1, UCase(tField), "CARDNO") > 0 Then
                 tType = "VARCHAR(192)"
-            ElseIf InStr(1, tField, "trackdata") > 0 Then
+            ElseIf InStr(1, UCase(tField), "TRACKDATA") > 0 Then
                 tType = "VARCHAR(192)"
             End If
 
@@ -463,19 +464,21 @@ Module modMysqlToMariaDB
                     End If
                 End If
 
-                If tNonUnique = 0 Then
+                If UCase(tKeyName) = "PRIMARY" Then
                     tKeyLayout = " PRIMARY KEY ( "
+                ElseIf tNonUnique = 0 Then
+                    tKeyLayout = " UNIQUE KEY " & tKeyName & " ( "
                 Else
                     tKeyLayout = " INDEX " & tKeyName & " ( "
                 End If
                 tResult = Trim(tLayoutStr)
             End If
 
-            ' Only with an auto-increment column are the columns of non_unique = 0 keys collected.
-            ' If that column sits after position 1 in such a key, a UNIQUE KEY led by it is
-            ' appended at the end.
+            ' Only with an auto-increment column are the columns of the primary key collected.
+            ' If that column sits after position 1 in it, a UNIQUE KEY led by it is appended at
+            ' the end.
             If Trim(autoFieldName) <> "" Then
-                If tNonUnique = 0 Then
+                If UCase(tKeyName) = "PRIMARY" Then
                     tKeyFieldCount = tKeyFieldCount + 1
                     ReDim Preserve pkFields(tKeyFieldCount)
                     pkFields(tKeyFieldCount) = tCol
@@ -491,9 +494,8 @@ Module modMysqlToMariaDB
             If tKeySeq = 1 Then
                 tKeyLayout = tKeyLayout & tCol
             Else
-                ' A later key column is skipped when its name already appears anywhere in the
-                ' clause text.
-                If InStr(1, tKeyLayout, tCol) = 0 Then
+                ' A later key column is skipped when it is already one of the clause's columns.
+                If InStr(1, tKeyLayout & ",", " " & tCol & ",") = 0 Then
                     tKeyLayout = tKeyLayout & ", " & tCol
                 End If
             End If

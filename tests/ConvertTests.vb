@@ -108,10 +108,21 @@ Public Class ConvertTests
     <Fact>
     Sub Convert_builds_the_layout_on_aria_with_keys_defaults_and_wider_personal_number_columns()
         ResetTarget()
-        WithForm(Sub(form)
-                     Search(form, form.chkKicho0, form.chkKicho1, form.chkEMR0)
-                     form.btnConv.PerformClick()
-                 End Sub)
+        ' a primary and a unique key whose later column is part of its name; personal numbers in other column names
+        Source("CREATE TABLE cs2002.gikey (gi_chart CHAR(8) NOT NULL, gi_seq INT NOT NULL AUTO_INCREMENT, gi_ymd CHAR(8) NOT NULL," &
+               " GI_JUMIN VARBINARY(13) NOT NULL, gi_sinbunnum VARBINARY(13) NOT NULL," &
+               " PRIMARY KEY (gi_chart, gi_seq), UNIQUE KEY gi_chart_ymd (gi_ymd, gi_chart)) ENGINE=MyISAM;" &
+               " INSERT INTO cs2002.gikey (gi_chart, gi_ymd, GI_JUMIN, gi_sinbunnum) VALUES" &
+               " ('00000001', '20251201', ENCODE('8001011234567', 'YOUR_DECODE_PASSWORD'), ENCODE('M12345678', 'YOUR_DECODE_PASSWORD'))," &
+               " ('00000002', '20251201', ENCODE('9205152345678', 'YOUR_DECODE_PASSWORD'), ENCODE('M87654321', 'YOUR_DECODE_PASSWORD'))")
+        Try
+            WithForm(Sub(form)
+                         Search(form, form.chkKicho0, form.chkKicho1, form.chkEMR0)
+                         form.btnConv.PerformClick()
+                     End Sub)
+        Finally
+            Source("DROP TABLE cs2002.gikey")
+        End Try
         Dim memo = CStr(Target("SHOW CREATE TABLE cs2002.memo").Rows(0)(1))
         Assert.Contains("ENGINE=Aria", memo)
         Assert.Contains("`memo_text` varchar(100) NOT NULL DEFAULT ' '", memo)
@@ -121,6 +132,14 @@ Public Class ConvertTests
         Assert.Contains("PRIMARY KEY (`memo_chart`,`memo_no`)", memo)
         Assert.Contains("UNIQUE KEY `memo_unique_key` (`memo_no`,`memo_chart`)", memo)
         Assert.Contains("KEY `memo_ymd` (`memo_ymd`)", memo)
+        Dim gikey = CStr(Target("SHOW CREATE TABLE cs2002.gikey").Rows(0)(1))
+        Assert.Contains("PRIMARY KEY (`gi_chart`,`gi_seq`)", gikey)
+        Assert.Contains("UNIQUE KEY `gi_chart_ymd` (`gi_ymd`,`gi_chart`)", gikey)
+        Assert.Contains("UNIQUE KEY `gikey_unique_key` (`gi_seq`,`gi_chart`)", gikey)
+        Assert.Equal({"00000001 8001011234567 M12345678", "00000002 9205152345678 M87654321"},
+                     From r As DataRow In Target("SELECT gi_chart, CAST(AES_DECRYPT(UNHEX(GI_JUMIN), 'YOUR_ENCRYPTION_KEY') AS CHAR)," &
+                                                 " CAST(AES_DECRYPT(UNHEX(gi_sinbunnum), 'YOUR_ENCRYPTION_KEY') AS CHAR) FROM cs2002.gikey ORDER BY 1").Rows
+                     Select $"{r(0)} {r(1)} {r(2)}")
         Dim emrchart = CStr(Target("SHOW CREATE TABLE emr.emrchart").Rows(0)(1))
         Assert.Contains("PRIMARY KEY (`ec_no`)", emrchart)
         Assert.DoesNotContain("UNIQUE", emrchart)
