@@ -166,7 +166,7 @@ Partial Public Class FrmMysqlToMariaDB
                     ' date.
                     If IsDate(Format(Val(inDate), "0000-00-00")) Then
                         ' Years up to 1753 are skipped and the search moves on to the next row.
-                        If CInt(Val(Strings.Left(inDate, 4))) > 1753 Then
+                        If Val(Strings.Left(inDate, 4)) > 1753 Then
                             inDate = Format(Val(inDate), "0000-00-00")
                             Exit For
                         End If

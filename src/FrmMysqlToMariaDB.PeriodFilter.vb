@@ -51,8 +51,7 @@ Partial Public Class FrmMysqlToMariaDB
                         End Select
                 End Select
 
-            ' CInt("31") is 31, so this branch handles convIndex 31.
-            Case CInt("31")
+            Case 31
                 ' EMRCHARTFORMS has its own column. Any other name starting with EMRF uses
                 ' emrf_ymd, and everything else returns an empty string.
                 Select Case UCase(tblName)

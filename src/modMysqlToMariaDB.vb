@@ -453,7 +453,7 @@ Module modMysqlToMariaDB
 
             ' A key is identified by non_unique joined with its name. When that changes, the open
             ' clause is closed with " ) " and a new one starts.
-            tLayoutStr = CStr(tNonUnique) & tKeyName
+            tLayoutStr = tNonUnique & tKeyName
             If Trim(tResult) <> Trim(tLayoutStr) Then
                 If Trim(tResult) <> "" Then
                     tKeyLayout = tKeyLayout & " ) "
