@@ -253,7 +253,6 @@ Partial Public Class FrmMysqlToMariaDB
 
             ' These codes must match the Case values in listLoad; checking boxes only adds codes,
             ' and their order here is the order of listing.
-            Dim loadCnt = New Integer() {}
             Dim loadList = New List(Of Integer)
 
             If chkKicho0.Checked Then loadList.Add(0)
@@ -267,9 +266,7 @@ Partial Public Class FrmMysqlToMariaDB
             If chkGum.Checked Then loadList.Add(40)
             If chkERP.Checked Then loadList.Add(50)
 
-            loadCnt = loadList.ToArray()
-
-            If loadCnt.Count = 0 Then
+            If loadList.Count = 0 Then
                 Call Msg("조회 할 데이터를 체크해주세요.", vbOKOnly, vbOK, "")
             Else
                 Select Case sender.Name
@@ -278,7 +275,7 @@ Partial Public Class FrmMysqlToMariaDB
                         ' do not mix in.
                         dgv.RowCount = 0
 
-                        For Each i As Integer In loadCnt
+                        For Each i As Integer In loadList
                             Call listLoad(i, ssaup, symd, eymd)
                         Next
 

@@ -19,7 +19,7 @@ Module modCommon
     Friend Function SuClientReadToString(KeyName As String, iniPath As String) As String
         Dim sBuilder As New StringBuilder(80)
 
-        Dim rtn As Integer = GetPrivateProfileString("0002", KeyName, " ", sBuilder, sBuilder.Capacity, Application.StartupPath & "\SuClient.ini")
+        GetPrivateProfileString("0002", KeyName, " ", sBuilder, sBuilder.Capacity, Application.StartupPath & "\SuClient.ini")
         SuClientReadToString = RTrim(GetStr(sBuilder.ToString, 0))
     End Function
 
@@ -140,8 +140,7 @@ Module modCommon
     End Function
 
     Public Function ComputerIPSeek(nComputer As String) As String
-        Dim strHostName As String = nComputer
-        Dim getHost As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(strHostName)
+        Dim getHost As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(nComputer)
 
         If Not IsNothing(getHost) Then
             ' Keeps only IPv4 addresses. If none remain, AddressList(0) throws.
