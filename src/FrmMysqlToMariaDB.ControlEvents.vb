@@ -7,7 +7,7 @@ Partial Public Class FrmMysqlToMariaDB
         Me.Dispose()
     End Sub
 
-    Private Sub dgv_CellClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgv.ColumnHeaderMouseClick
+    Private Sub dgv_ColumnHeaderMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles dgv.ColumnHeaderMouseClick
         Dim SetAllCheck = Sub(inEnabled As Boolean)
                               With dgv
                                   For ii As Integer = 0 To .RowCount - 1

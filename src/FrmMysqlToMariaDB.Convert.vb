@@ -136,7 +136,7 @@ Partial Public Class FrmMysqlToMariaDB
         Dim convIndex As Integer
         Dim lastRow As Integer
         Dim MysqlTblCount As Integer
-        Dim MaridTblCount As Integer
+        Dim MariaTblCount As Integer
         Dim dbCrePrev As String
         Dim ConvErr As Boolean
 
@@ -215,12 +215,12 @@ Re_Start:
                     End If
                     GoTo NextDBConv : ''' <== 변환 오류 : 다음 테이블로..
                 End Try
-                MaridTblCount = MariaTableCount(myCon, dbName, tableName)
+                MariaTblCount = MariaTableCount(myCon, dbName, tableName)
                 ' A count mismatch is logged and retried only under the same conditions. Otherwise
                 ' it passes silently.
-                If (MysqlTblCount = MaridTblCount) = False Then
+                If (MysqlTblCount = MariaTblCount) = False Then
                     If chkErr.Checked And ConvErr = False Then
-                        Call MakeLog(Trim(txtPath.Text), "데이터 변환 카운트 오류 - Database: " & LSet(dbName, 20) & "Table: " & LSet(tableName, 20) & "   MySql_Count: " & LSet(MysqlTblCount, 20) & "   Maria_Count: " & LSet(MaridTblCount, 20), ConvTime)
+                        Call MakeLog(Trim(txtPath.Text), "데이터 변환 카운트 오류 - Database: " & LSet(dbName, 20) & "Table: " & LSet(tableName, 20) & "   MySql_Count: " & LSet(MysqlTblCount, 20) & "   Maria_Count: " & LSet(MariaTblCount, 20), ConvTime)
                         ConvErr = True : GoTo Re_Start
                     End If
                 End If
@@ -228,10 +228,10 @@ Re_Start:
                 ' After a retry, the outcome is always logged, whether or not the counts now
                 ' match.
                 If ConvErr = True Then
-                    If MysqlTblCount = MaridTblCount Then
-                        Call MakeLog(Trim(txtPath.Text), "  ☞  " & "O 데이터 재변환 성공 - Database: " & LSet(dbName, 20) & "Table: " & LSet(tableName, 20) & "   MySql_Count: " & LSet(MysqlTblCount, 20) & "   Maria_Count: " & LSet(MaridTblCount, 20), ConvTime)
+                    If MysqlTblCount = MariaTblCount Then
+                        Call MakeLog(Trim(txtPath.Text), "  ☞  " & "O 데이터 재변환 성공 - Database: " & LSet(dbName, 20) & "Table: " & LSet(tableName, 20) & "   MySql_Count: " & LSet(MysqlTblCount, 20) & "   Maria_Count: " & LSet(MariaTblCount, 20), ConvTime)
                     Else
-                        Call MakeLog(Trim(txtPath.Text), "  ☞  " & "X 데이터 재변환 카운트 오류 - Database: " & LSet(dbName, 20) & "Table: " & LSet(tableName, 20) & "   MySql_Count: " & LSet(MysqlTblCount, 20) & "   Maria_Count: " & LSet(MaridTblCount, 20), ConvTime)
+                        Call MakeLog(Trim(txtPath.Text), "  ☞  " & "X 데이터 재변환 카운트 오류 - Database: " & LSet(dbName, 20) & "Table: " & LSet(tableName, 20) & "   MySql_Count: " & LSet(MysqlTblCount, 20) & "   Maria_Count: " & LSet(MariaTblCount, 20), ConvTime)
                     End If
                 End If
 
@@ -331,7 +331,7 @@ NextDBConv:
         Dim FileName As String
         Dim encryptExist As Boolean
         Dim whereWord As String = ""
-        Dim encryptWhere As String = ""
+        Dim encryptSet As String = ""
         Dim columnLayout As String = ""
         Dim selectLayout As String = ""
         Dim mysqlTblName As String
@@ -342,8 +342,8 @@ NextDBConv:
         Dim setup237 As String
 
         setup237 = UCase(WSREC.Setup237)
-        ' encryptWhere is filled here and later used as the SET clause of the UPDATE.
-        If setup237 = "Y" Then encryptExist = encryptFieldExist(tCon, dbName, tblName, encryptWhere)
+        ' encryptSet is filled here and later used as the SET clause of the UPDATE.
+        If setup237 = "Y" Then encryptExist = encryptFieldExist(tCon, dbName, tblName, encryptSet)
         selectLayout = columnLayoutSeek(tCon, dbName, tblName, "", "", columnLayout) ''' <== Setup39 변환여부
         ' A date filter applies only when convIndex is above 2, termIndex is "1" and this is not a
         ' retry.
@@ -457,7 +457,7 @@ NextDBConv:
             If encryptExist Then
                 ''' <summary> 암호화처리(필드는 보류) </summary>
                 sqlQuery = " UPDATE " & mysqlTblName & " SET "
-                sqlQuery = sqlQuery & encryptWhere
+                sqlQuery = sqlQuery & encryptSet
                 My_EXECUTE(myCon, sqlQuery, dbName)
             End If
 

@@ -197,22 +197,22 @@ Module modCommon
     ' 숨김해제처리
     '--------------------------------------------------------------------------------
     Public Function Decryptsql(decodStr As String, Optional Aliasname As String = "") As String
-        Dim tDate As String = ""
+        Dim tResult As String = ""
         Dim passW As String = "YOUR_DECODE_PASSWORD"
 
         ' When Setup237 is "Y", the column expression is wrapped in MySQL DECODE with the fixed
         ' key. Otherwise it is returned unchanged.
         Select Case UCase(WSREC.Setup237)
             Case "Y"
-                tDate = "DECODE(" & decodStr & ", '" & passW & "') "
+                tResult = "DECODE(" & decodStr & ", '" & passW & "') "
             Case Else
-                tDate = decodStr
+                tResult = decodStr
         End Select
 
         ' For example, Decryptsql("name", "nm") with Setup237 not "Y" gives "name AS nm ".
-        If Trim(Aliasname) <> "" Then tDate = tDate & " AS " & Aliasname & " "
+        If Trim(Aliasname) <> "" Then tResult = tResult & " AS " & Aliasname & " "
 
-        Decryptsql = tDate
+        Decryptsql = tResult
     End Function
 
 

@@ -413,7 +413,7 @@ Module modMysqlToMariaDB
                                  tblName As String,
                                  Optional autoFieldName As String = "") As String
         Dim tKeyName As String = ""
-        Dim tResult As String = ""
+        Dim tOpenKey As String = ""
         Dim tTableLayout As String = ""
         Dim tKeyLayout As String = ""
         Dim tUniqueKeyField As String = ""
@@ -434,7 +434,7 @@ Module modMysqlToMariaDB
         End If
 
         Dim tNonUnique, tKeySeq As Integer
-        Dim tCol, tLayoutStr As String
+        Dim tCol, tRowKey As String
 
         ' Sorting by non_unique, key name and sequence keeps each key's columns together and in
         ' order, with non_unique = 0 keys ahead of ordinary indexes; the grouping below relies on
@@ -453,9 +453,9 @@ Module modMysqlToMariaDB
 
             ' A key is identified by non_unique joined with its name. When that changes, the open
             ' clause is closed with " ) " and a new one starts.
-            tLayoutStr = tNonUnique & tKeyName
-            If Trim(tResult) <> Trim(tLayoutStr) Then
-                If Trim(tResult) <> "" Then
+            tRowKey = tNonUnique & tKeyName
+            If Trim(tOpenKey) <> Trim(tRowKey) Then
+                If Trim(tOpenKey) <> "" Then
                     tKeyLayout = tKeyLayout & " ) "
                     If Trim(tTableLayout) = "" Then
                         tTableLayout = tKeyLayout
@@ -471,7 +471,7 @@ Module modMysqlToMariaDB
                 Else
                     tKeyLayout = " INDEX " & tKeyName & " ( "
                 End If
-                tResult = Trim(tLayoutStr)
+                tOpenKey = Trim(tRowKey)
             End If
 
             ' Only with an auto-increment column are the columns of the primary key collected.
@@ -544,7 +544,7 @@ Module modMysqlToMariaDB
         Dim tTableName As String = dbName & "." & tblName
         Dim tField As String
         Dim tDt As DataTable
-        Dim tCheckNeede As Boolean
+        Dim tCheckNeeded As Boolean
         Dim tHasResult As Boolean = False
         updateStr = ""
 
@@ -560,7 +560,7 @@ Module modMysqlToMariaDB
 
         For Each Row As DataRow In tDt.Rows
             tField = Trim(Row.Item("Field") & "")
-            tCheckNeede = False
+            tCheckNeeded = False
 
             ' Any column name containing one of these words is a candidate, except JUMIN columns
             ' in I020. It is encrypted only if its table is listed below or matches one of the
@@ -582,26 +582,26 @@ Module modMysqlToMariaDB
                         Select Case UCase(tField)
                             ' These two columns are left unencrypted even in the listed tables.
                             Case "MSG2_CLIENTJUMIN", "MSG4_CLIENTJUMIN"
-                                tCheckNeede = False
+                                tCheckNeeded = False
                             Case Else
-                                tCheckNeede = True
+                                tCheckNeeded = True
                         End Select
                     Case Else
                         Select Case UCase(Left(tblName, 2))
                             Case "SN"
-                                tCheckNeede = True
+                                tCheckNeeded = True
                             Case "JR", "JN", "GI"
-                                tCheckNeede = True
+                                tCheckNeeded = True
                             Case Else
                                 Select Case UCase(Left(tblName, 3))
                                     Case "CJR", "CJN"
-                                        tCheckNeede = True
+                                        tCheckNeeded = True
                                 End Select
                         End Select
                 End Select
             End If
 
-            If tCheckNeede = True Then
+            If tCheckNeeded = True Then
                 whereStatements.Add(tField)
 
                 If Trim(updateStr) = "" Then
