@@ -1,4 +1,4 @@
-''' <summary>Jobs 5 to 8 and 10: stop, table search, tick all, the group boxes and exit.</summary>
+''' <summary>The window's controls: stop, table search, tick all, the group boxes and exit.</summary>
 Public Class ControlTests
     <Fact>
     Sub Stop_ends_the_conversion_after_the_current_table_and_the_next_convert_goes_on()

@@ -1,4 +1,4 @@
-''' <summary>Jobs 2 to 4: connect, search and convert, against the sample source and the target MariaDB.</summary>
+''' <summary>Connect, search and convert, against the sample source and the target MariaDB.</summary>
 Public Class ConvertTests
     Private ReadOnly LogFolder As String = IO.Path.Combine(Application.StartupPath, "temp_MysqlToMariaDB")
 

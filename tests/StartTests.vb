@@ -1,4 +1,4 @@
-''' <summary>Job 1: the window opens, reads SuClient.ini or its defaults, and connects to the source.</summary>
+''' <summary>The window opens, reads SuClient.ini or its defaults, and connects to the source.</summary>
 Public Class StartTests
     Private ReadOnly IniFile As String = IO.Path.Combine(Application.StartupPath, "SuClient.ini")
 
